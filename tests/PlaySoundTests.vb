@@ -6,6 +6,8 @@ Imports Xunit
 ' Needs sox and stubs/libwinmm.so on LD_LIBRARY_PATH. ALSA's file plugin is made the sound
 ' device, so what is played lands in a file. One class: both tests set the same device.
 Public Class PlaySoundTests
+    Implements IDisposable
+
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly device As String = Path.Combine(dir, "device.wav")
 
@@ -15,25 +17,27 @@ Public Class PlaySoundTests
         Environment.SetEnvironmentVariable("AUDIODEV", "file:'" + device + "',wav")
     End Sub
 
-    Private Shared Function Sox(ByVal command As String, ByVal arguments As String) As String
-        Dim info As New ProcessStartInfo(command, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using p As Process = Process.Start(info)
-            Dim output As String = p.StandardOutput.ReadToEnd()
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(dir, True)
+    End Sub
+
+    Private Shared Sub Sox(ByVal arguments As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("sox", arguments) With {.UseShellExecute = False})
             p.WaitForExit()
             Assert.Equal(0, p.ExitCode)
-            Return output.Trim()
         End Using
-    End Function
+    End Sub
 
     <Fact>
     Public Sub PlaysTheWholeFileBeforeReturning()
         Dim tone As String = Path.Combine(dir, "tone.wav")
-        Sox("sox", "-n -r 8000 -c 1 """ + tone + """ synth 0.5 sine 440")
+        Sox("-n -r 8000 -c 1 """ + tone + """ synth 0.5 sine 440")
 
         Call New PlaySound().playby(tone)
 
-        Dim played As Double = Double.Parse(Sox("soxi", "-D """ + device + """"), Globalization.CultureInfo.InvariantCulture)
-        Assert.InRange(played, 0.5, 0.6)
+        ' Read at once: the device file is whole only if playby waited for the sound to end.
+        Dim toneLength As Long = New FileInfo(tone).Length
+        Assert.InRange(New FileInfo(device).Length, toneLength, toneLength * 11 \ 10)
     End Sub
 
     <Fact>
