@@ -8,7 +8,7 @@ Module Example
         Dim wavFile As String = args(0)
         Call New TEMPer1W.PlaySound().playby(wavFile)
         Dim sent As Boolean = TEMPer1W.SendEmail.sendEmial(args(1), args(2), args(2), "",
-            "Temperature alarm: " + wavFile, "<p>Alarm sound <b>" + wavFile + "</b> was played.</p>", args(3))
+            "Temperature alarm: " + wavFile, "<p>Temperature alarm, sound file <b>" + wavFile + "</b>.</p>", args(3))
         Console.WriteLine("sendEmial returned " + sent.ToString())
         Return 0
     End Function
