@@ -18,6 +18,9 @@ Public Class SendEmail
             client.Send(mail)  '发送邮件
         Catch ex As Exception
             Return False
+        Finally
+            mail.Dispose()
+            client.Dispose()
         End Try
         Return True
     End Function
